@@ -15,8 +15,7 @@ namespace FixPermissions
             if (!File.Exists(Environment.CurrentDirectory + "\\gta_sa.exe"))
             {
                 MessageBox.Show("GTA: San Andreas does not exist!");
-                // The process never exits after the message.
-                while (true) { Thread.Sleep(1); }
+                return;
             }
             FileSystemRights NewRights = FileSystemRights.FullControl;
             FileSystemAccessRule NewAccessRule = new FileSystemAccessRule(new SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, null), NewRights, AccessControlType.Allow);
