@@ -3,7 +3,6 @@ using System.IO;
 using System.Security.AccessControl;
 using System.Windows.Forms;
 using System.Security.Principal;
-using System.Threading;
 
 namespace FixPermissions
 {
