@@ -21,8 +21,7 @@ namespace FixPermissions
             DirectoryInfo di = new DirectoryInfo(Environment.CurrentDirectory);
             DirectorySecurity ds = di.GetAccessControl(AccessControlSections.Access);
             ds.AddAccessRule(NewAccessRule);
-            InheritanceFlags iflags = InheritanceFlags.ObjectInherit;
-            iflags = InheritanceFlags.ContainerInherit | InheritanceFlags.ObjectInherit;
+            InheritanceFlags iflags = InheritanceFlags.ContainerInherit | InheritanceFlags.ObjectInherit;
             // InheritOnly means this rule reaches only the files and subfolders, not the folder
             // itself; the earlier rule covers the folder.
             NewAccessRule = new FileSystemAccessRule(new SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, new SecurityIdentifier("S-1-0-0")),
