@@ -30,8 +30,7 @@ Namespace SetPermissions
 			Dim objSID As New ADSSECURITYLib.ADsSID()
 			objSID.SetAs(ADSSECURITYLib.ADS_SID_FORMAT.ADS_SID_SAM, UserName)
 
-			Dim GroupSID As Object
-			GroupSID = objSID.GetAs(ADSSECURITYLib.ADS_SID_FORMAT.ADS_SID_SDDL)
+			objSID.GetAs(ADSSECURITYLib.ADS_SID_FORMAT.ADS_SID_SDDL)
 
 			ACE1 = New ActiveDs.AccessControlEntry()
 			ACE1.Trustee = UserName
