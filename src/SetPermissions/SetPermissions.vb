@@ -13,7 +13,6 @@ Namespace SetPermissions
 			vPhysicalPath = "c:\inetpub\wwwroot\expression"
 			' No error is caught, so if this grant fails the next one never runs.
 			SetPermissionsEx(vPhysicalPath, Environment.MachineName & "\ASPNET")
-			vPhysicalPath = "c:\inetpub\wwwroot\expression"
 			SetPermissionsEx(vPhysicalPath, Environment.MachineName & "\IUSR_" & Environment.MachineName)
 		End Sub
 
